@@ -171,14 +171,14 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
-        tvFiles.Width = Me.Width - 6
+        tvFiles.Width = Me.ClientSize.Width - 6
         ' Keeps 30 pixels plus 3-pixel margins for the name row, e.g. a height of 186 gives a tree
         ' of 150.
-        tvFiles.Height = Me.Height - 3 - 30 - 3
+        tvFiles.Height = Me.ClientSize.Height - 3 - 30 - 3
         txtName.Top = tvFiles.Bottom + 3
         lblSaveAs.Top = tvFiles.Bottom + 5
         txtName.Left = lblSaveAs.Right + 3
-        txtName.Width = Me.Width - lblSaveAs.Width - 3 - 3 - 3
+        txtName.Width = Me.ClientSize.Width - lblSaveAs.Width - 3 - 3 - 3
     End Sub
 
 
