@@ -63,7 +63,7 @@ Public Class frmMain
                 Loop
                 Dim AppPath As String
                 ' The blank template Empty.xls must sit in the same folder as the executable.
-                AppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase)
+                AppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
                 If System.IO.File.Exists(FileName) Then
                     ' No is the default, and answering No exits without copying.
                     If MessageBox.Show("A file with this name already exists - do you wish to overwrite?", "Office Mobile", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
@@ -72,7 +72,7 @@ Public Class frmMain
                     End If
                 End If
                 System.IO.File.Copy(AppPath + "\Empty.xls", FileName, True)
-                Process.Start("pxl.exe", FileName)
+                Process.Start("pxl.exe", """" & FileName & """")
             Catch ex As Exception
                 MessageBox.Show("Unable to create new Excel document.", "Office Mobile", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             End Try

@@ -57,7 +57,7 @@ Public Class frmMain
                     strFile = strFile.Replace("\\", "\")
                 Loop
                 Dim strSource As String = System.IO.Path.GetDirectoryName( _
-                System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+                System.Reflection.Assembly.GetExecutingAssembly().Location)
                 If System.IO.File.Exists(strFile) Then
                     ' No is the default button, and answering No exits without creating anything.
                     If MessageBox.Show("A file with this name already exists - do you wish to overwrite?", "Office Mobile", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
@@ -67,7 +67,7 @@ Public Class frmMain
                 End If
                 ' Overwrite is allowed here because an existing file was confirmed above.
                 System.IO.File.Copy(strSource & "\Empty.doc", strFile, True)
-                System.Diagnostics.Process.Start("pword.exe", strFile)
+                System.Diagnostics.Process.Start("pword.exe", """" & strFile & """")
             Catch
                 MessageBox.Show("Unable to create new Word document.", "Office Mobile", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             End Try
