@@ -94,7 +94,7 @@ Partial Public Class JobTests
 
     <Fact>
     Public Sub SelectShowsThePathAndTheTreeResetsBrowseMode()
-        Dim node = Open(folder)
+        Open(folder)
         Dim path = folder.Replace("/", "\") & "\"
         Assert.Equal(path, form.txtName.Text)
         form.MenuItemName.PerformClick()
