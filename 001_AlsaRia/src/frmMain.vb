@@ -14,7 +14,7 @@ Public Class frmMain
     Private Const icoClose = 1
     Private Const icoFile = 2
 
-    Private Sub frmSaveAs_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim node As New TreeNode()
         Try
             node.ImageIndex = icoClose

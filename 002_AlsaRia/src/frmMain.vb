@@ -11,7 +11,7 @@ Public Class frmMain
         System.Windows.Forms.Application.Run(New frmMain())
     End Sub
 
-    Private Sub frmSaveAs_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim tn As TreeNode = New TreeNode
         Try
             tn.ImageIndex = icoClose
