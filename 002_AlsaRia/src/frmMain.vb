@@ -86,11 +86,11 @@ Public Class frmMain
     End Sub
 
     Private Sub tvFiles_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvFiles.AfterSelect
-        Dim strFile As String = "\" & e.Node.FullPath & "\"
-        Do While strFile.IndexOf("\\") <> -1
-            strFile = strFile.Replace("\\", "\")
+        Dim strFolder As String = "\" & e.Node.FullPath & "\"
+        Do While strFolder.IndexOf("\\") <> -1
+            strFolder = strFolder.Replace("\\", "\")
         Loop
-        txtName.Text = strFile
+        txtName.Text = strFolder
     End Sub
 
     Private Sub tvFiles_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvFiles.BeforeExpand
@@ -160,10 +160,10 @@ Public Class frmMain
         txtName.Enabled = False
         MenuItemCancel.Text = "Cancel"
         MenuItemName.Text = "Name"
-        Dim strFile As String = "\" & tvFiles.SelectedNode.FullPath & "\"
-        Do While strFile.IndexOf("\\") <> -1
-            strFile = strFile.Replace("\\", "\")
+        Dim strFolder As String = "\" & tvFiles.SelectedNode.FullPath & "\"
+        Do While strFolder.IndexOf("\\") <> -1
+            strFolder = strFolder.Replace("\\", "\")
         Loop
-        txtName.Text = strFile
+        txtName.Text = strFolder
     End Sub
 End Class
