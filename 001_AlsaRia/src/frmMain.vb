@@ -142,7 +142,6 @@ Public Class frmMain
                 parentNode.Nodes.Add(newDir)
                 newDir.Nodes.Add("")
             Next
-            sortList.Sort()
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
